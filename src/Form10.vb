@@ -8,6 +8,7 @@ Public Class Form10
     Dim CALL_adi As String
     Dim BAND_adi As String
     Dim MODE_adi As String
+    Dim SUBMODE_adi As String
     Dim DATE_adi As String
     Dim TIME_adi As String
 
@@ -25,6 +26,7 @@ Public Class Form10
         End If
 
         Label1.Text = ""
+        Label3.Text = get_date_before
 
     End Sub
     Private Sub load_posi_Form()
@@ -83,7 +85,7 @@ Public Class Form10
     End Sub
 
     Private Sub MatchToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MatchToolStripMenuItem.Click
-        Dim myForm4 As New Form4()
+        Dim myForm4 As Form4 = Form4
         myForm4.ShowDialog(Me)
         ' ShowDialog does not dispose the form when it closes, so it is disposed here.
         myForm4.Dispose()
@@ -125,7 +127,7 @@ Public Class Form10
             ' "2014-03-12 12:34" gives "20140312" and "1234".
             buf5 = Microsoft.VisualBasic.Mid(tmp4, 12, 5)
             buf5 = Replace(buf5, ":", "")
-            PrintLine(fileNo2, tmp3 & "," & tmp5 & "," & tmp6 & "," & buf4 & "," & buf5)
+            PrintLine(fileNo2, tmp3 & "," & tmp5 & "," & tmp6 & "," & buf4 & "," & buf5 & "," & tmp2)
 
         Loop
         sr.Close()
@@ -141,11 +143,11 @@ Public Class Form10
             web_flag = 4
 
             If CheckBox1_Checked_str = "1" Then
-                Dim yyyy As String = Form1.ComboBox1.Text()
+                Dim yyyy As String = ComboBox1.Text()
                 now_get_yyyy = yyyy
-                Dim mm As String = Form1.ComboBox2.Text()
+                Dim mm As String = ComboBox2.Text()
                 now_get_mm = mm
-                Dim dd As String = Form1.ComboBox3.Text()
+                Dim dd As String = ComboBox3.Text()
                 now_get_dd = dd
                 get_date_before = now_get_yyyy & "-" & now_get_mm & "-" & now_get_dd
 
@@ -176,6 +178,14 @@ Public Class Form10
 
         End With
 
+    End Sub
+
+    Private Sub CheckBox1_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBox1.CheckedChanged
+        If CheckBox1.Checked = True Then
+            CheckBox1_Checked_str = "1"
+        Else
+            CheckBox1_Checked_str = "0"
+        End If
     End Sub
 
     Private Function OpenWebWait() As Boolean
@@ -258,7 +268,15 @@ Public Class Form10
                 ' Both lines are written from the last values seen, so a record lacking a field
                 ' reuses the previous record's value.
                 If InStr(tmp, "<eor>") > 0 Then
-                    PrintLine(fileNo2, buf4)
+                    ' With the SUBMODE setting on, a record's SUBMODE is written as its mode.
+                    If SUBMODE_to_MODE = "Yes" And SUBMODE_adi <> "" Then
+                        buf4 = Replace(buf4, "," & MODE_adi & ",", "," & SUBMODE_adi & ",")
+                        MODE_adi = SUBMODE_adi
+                    End If
+                    ' The station's own call is the sixth field; a record without one leaves it empty.
+                    PrintLine(fileNo2, buf4 & "," & APP_LoTW_OWNCALL_adi)
+                    APP_LoTW_OWNCALL_adi = ""
+                    SUBMODE_adi = ""
                     ' "20M" becomes "20". Every uppercase M is removed, not only a trailing one.
                     buf1 = Replace(BAND_adi, "M", "")
                     ' Key line layout: call, date and time joined, band, mode. For example
@@ -287,6 +305,10 @@ Public Class Form10
                     AryString = RetString.Split(str, System.StringSplitOptions.None)
                     MODE_adi = AryString(1)
                     buf4 = buf4 & MODE_adi & ","
+                ElseIf InStr(tmp, "<APP_LoTW_OWNCALL:") > 0 Then
+                    APP_LoTW_OWNCALL_adi = tmp.Split(">"c)(1)
+                ElseIf InStr(tmp, "<SUBMODE:") > 0 Then
+                    SUBMODE_adi = tmp.Split(">"c)(1)
                 ElseIf InStr(tmp, "<APP_LoTW_MODEGROUP:") > 0 Then
 
                 ElseIf InStr(tmp, "<QSO_DATE:") > 0 Then

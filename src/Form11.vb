@@ -124,7 +124,7 @@ Public Class Form11
     Private Sub MatchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MatchToolStripMenuItem.Click
         ' ShowDialog does not dispose the form it shows, so it is disposed here after the dialog
         ' closes.
-        Dim f2 As New Form4()
+        Dim f2 As Form4 = Form4
         f2.ShowDialog(Me)
         f2.Dispose()
     End Sub

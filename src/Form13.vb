@@ -10,6 +10,14 @@ Public Class Form13
 
     Private Sub Form13_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
+        If System.IO.File.Exists(strPath & "ini\Form13_posi.ini") Then
+            load_posi_Form()
+            Me.Top = Val(Form13_Top)
+            Me.Left = Val(Form13_Left)
+            Me.Height = Val(Form13_Height)
+            Me.Width = Val(Form13_Width)
+            Form13_disp_flag = 1
+        End If
         Me.Text = " [ 表示 ] をクリック"
 
     End Sub

@@ -33,7 +33,7 @@ Public Class Form14
 
         Me.MinimizeBox = False
 
-        If System.IO.File.Exists(strPath & "ini\Form141_posi.ini") Then
+        If System.IO.File.Exists(strPath & "ini\Form14_posi.ini") Then
             Call load_posi_Form()
             Me.Top = Val(Form14_Top)
             Me.Left = Val(Form14_Left)
@@ -1801,7 +1801,7 @@ Public Class Form14
     End Sub
 
     ''' <summary>
-    ''' Merges QSL_rcvd_Mark.csv (letter in column 0, replacement in column 3) into qsl_rcvd.csv.
+    ''' Merges QSL_rcvd_Mark.csv (letter in column 0, replacement in column 2) into qsl_rcvd.csv.
     ''' </summary>
     Private Sub TooQSLrcvdmarkToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TooQSLrcvdmarkToolStripMenuItem.Click
         Dim j As Integer
@@ -1838,7 +1838,7 @@ Public Class Form14
                     itemAry = tmp.Split(delimStr, System.StringSplitOptions.None)
 
                     buf1 = itemAry(0)
-                    buf3 = itemAry(3)
+                    buf3 = itemAry(2)
                     tmp1 = buf1 & ",CFM," & buf3
 
                     If Trim(buf3) = "" Then
@@ -1982,7 +1982,7 @@ Public Class Form14
     Private Sub EditqslrcvdmarkToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditqslrcvdmarkToolStripMenuItem.Click
         Label1.Text = ""
         Label2.Text = ""
-        Dim f3 As New Form3
+        Dim f3 As New Form60
         f3.Show()
 
     End Sub

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.IO.File         'File.Copy() File.Exist()
 Imports System.Text
 Imports Microsoft.VisualBasic.FileIO
 
@@ -10,6 +9,13 @@ Public Class Form60
     Dim Form60_Width As String
 
     Private Sub Form60_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If File.Exists(strPath & "ini\Form60_posi.ini") Then
+            load_posi_Form()
+            Me.Top = Val(Form60_Top)
+            Me.Left = Val(Form60_Left)
+            Me.Height = Val(Form60_Height)
+            Me.Width = Val(Form60_Width)
+        End If
         ' disp_csv_sub reads fileName, so it must be set before the call.
         fileName = strPath & "QSL_Rcvd_Mark.csv"
 

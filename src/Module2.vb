@@ -322,7 +322,7 @@ Module Module2
 
             tmp = buf_ary(5)
 
-            If InStr(buf, "/") > 0 Then
+            If InStr(tmp, "/") > 0 Then
                 Dim buf7() As String = tmp.Split(New String() {"/"}, StringSplitOptions.None)
                 tmp1 = "%/" & buf7(1)
             Else
