@@ -198,6 +198,9 @@ Public Class Form60
     Private Sub SAVEToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SAVEToolStripMenuItem.Click
         Button8_sub()
         CsvFileSave(strPath & "QSL_Rcvd_Mark.csv")
+        ' Form14 asks for the marks to be edited until this is set.
+        edit_QSL_mark = "Yes"
+        PutIni("QSL_mark", "edit_QSL_mark", edit_QSL_mark, strPath & "LoTW2Thw.ini")
         fileName = strPath & "QSL_Rcvd_Mark.csv"
         disp_csv_sub()
     End Sub

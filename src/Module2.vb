@@ -329,7 +329,7 @@ Module Module2
                 tmp1 = ""
             End If
 
-            lbuf1 = buf1 & "/" & buf2 & "/" & buf3 & " " & buf4 & ":" & buf5 & " " & tmp1
+            lbuf1 = buf1 & "/" & buf2 & "/" & buf3 & " " & buf4 & ":" & buf5
 
             ' The window runs 15 minutes either side of the LoTW time, and AddMinutes carries
             ' across day, month and year ends, so a time of 00:10 gives a start of 23:55 on the

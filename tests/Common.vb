@@ -26,3 +26,13 @@ Module Common
         t.Start()
     End Sub
 End Module
+
+''' <summary>
+''' Removes the test's folder after each test.
+''' </summary>
+Public Class FolderTests
+    Implements IDisposable
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(strPath.TrimEnd("\"c), True)
+    End Sub
+End Class

@@ -1,4 +1,5 @@
 Public Class StartTests
+    Inherits FolderTests
     <Fact>
     Sub Settings_are_saved_and_shown_again()
         Dim d As String = NewFolder()
