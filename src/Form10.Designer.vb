@@ -195,7 +195,7 @@ Partial Class Form10
         Me.Button3.TabIndex = 76
         Me.Button3.Text = "Button3"
         Me.Button3.UseVisualStyleBackColor = True
-        Me.Button3.Visible = False
+        Me.Button3.Visible = True
         '
         'Form10
         '

@@ -13,14 +13,18 @@ Module Common
         Return d
     End Function
 
+    Public Closed As String
+
     ''' <summary>
-    ''' Closes a message box or dialog that the job opens, once it waits for the user.
+    ''' Closes a message box or dialog that the job opens, once it waits for the user; Closed
+    ''' keeps its title.
     ''' </summary>
     Sub CloseDialogs(Optional ByVal formType As String = "MessageBoxForm")
+        Closed = Nothing
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If f.GetType().Name = formType Then t.Stop() : f.Close()
+                                   If f.GetType().Name = formType Then t.Stop() : Closed = f.Text : f.Close()
                                Next
                            End Sub
         t.Start()
