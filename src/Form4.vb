@@ -187,6 +187,8 @@ Public Class Form4
         MatchNGlotwcsvChecktxtToolStripMenuItem.Enabled = True
 
         Step_disp(10, "照 合 終 了")
+        ' Form14's 照合 reads the whole of lotwreport.csv again.
+        newadd_lotwreport_csv = ""
         error_log_flag = 0
         FileClose(fileNo40)
     End Sub

@@ -20,6 +20,7 @@ static int nlines;
 static char *field[NBUF][NF + 1];
 static Entry *idx;
 static int nidx, ipos;
+static char key[256];
 
 /* Reads the records of the file at path (backslashes turned into '/') into *out. */
 static int load(const char *path, char ***out, char *unix_path)
@@ -188,18 +189,22 @@ int idx_open(const char *s, TIDXh *p)
 /* The record number of the first entry with that call, else 0. */
 int idx_search(TIDXh *p, const char *s, int l)
 {
+    snprintf(key, sizeof key, "%s", s);
     for (ipos = 0; ipos < nidx; ipos++)
         if (strcmp(idx[ipos].call, s) == 0)
             return idx[ipos].recno;
     return 0;
 }
 
-/* The record number of the next entry in index order, 0 past the last. */
+/* The record number of the next entry in index order with the searched call, 0 past the last. */
 int idx_next(TIDXh *p)
 {
     if (ipos < nidx)
         ipos++;
-    return ipos < nidx ? idx[ipos].recno : 0;
+    if (ipos < nidx && strcmp(idx[ipos].call, key) == 0)
+        return idx[ipos].recno;
+    ipos = nidx;
+    return 0;
 }
 
 void idx_close(TIDXh *p)
