@@ -479,9 +479,9 @@ Public Class Form11
                 tmp1 = Replace(tmp, """", "")
                 tmp1 = Replace(tmp1, vbTab, "")
                 tmp1 = Trim(tmp1)
-                ' Only lines containing a text input inside a NOWRAP cell are processed. The
-                ' nested checks then apply the same cleanup Button1_sub_2 uses.
-                If InStr(tmp1, "<TD NOWRAP><INPUT TYPE=text") > 0 Then
+                ' Lines with a text input inside a NOWRAP cell are the query form's, as in
+                ' Button1_sub_2, and are skipped. The nested checks apply Button1_sub_2's cleanup.
+                If InStr(tmp1, "<TD NOWRAP><INPUT TYPE=text") = 0 Then
                     If InStr(tmp1, "<TD NOWRAP>") > 0 Then
                         tmp1 = Replace(tmp1, "<TD NOWRAP><A HREF=", "")
                         tmp1 = Replace(tmp1, "TARGET=_new>Details</A></TD>", "")

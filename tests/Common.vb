@@ -19,12 +19,17 @@ Module Common
     ''' Closes a message box or dialog that the job opens, once it waits for the user; Closed
     ''' keeps its title.
     ''' </summary>
-    Sub CloseDialogs(Optional ByVal formType As String = "MessageBoxForm")
+    Sub CloseDialogs(Optional ByVal formType As String = "MessageBoxForm", Optional ByVal count As Integer = 1)
         Closed = Nothing
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If f.GetType().Name = formType Then t.Stop() : Closed = f.Text : f.Close()
+                                   If f.GetType().Name = formType Then
+                                       count -= 1
+                                       If count = 0 Then t.Stop()
+                                       Closed = f.Text
+                                       f.Close()
+                                   End If
                                Next
                            End Sub
         t.Start()
