@@ -1327,7 +1327,7 @@ Public Class Form14
         ProgressBar1.Minimum = 1
         fp = 0
 
-        For i = 0 To Match_NG_lotw_csv_rec
+        For i = 0 To Match_NG_lotw_csv_rec - 1
 
             Dim utctime1 As Date
             Dim jsttime1 As Date

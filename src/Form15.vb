@@ -90,6 +90,8 @@ Public Class Form15
         Form15_Left = Me.Left
         save_posi_Form()
         Form15_disp_flag = 0
+        ' Ends ShowDialog (Form14) under Mono too, where hiding a modal form does not.
+        Me.DialogResult = DialogResult.Cancel
         Me.Hide()
     End Sub
 

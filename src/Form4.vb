@@ -199,8 +199,7 @@ Public Class Form4
 
     Private Sub Show_view(ByVal fm As Form)
         Form_flag = 4
-        fm.ShowDialog(Me)
-        fm.Dispose()
+        fm.Show()
     End Sub
 
     Private Sub MatchOKhdbcsvToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MatchOKhdbcsvToolStripMenuItem.Click

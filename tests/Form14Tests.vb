@@ -33,6 +33,7 @@ Public Class Form14Tests
         Dim check As String = File.ReadAllText(d & "/all_hdb/Match_NG_lotw_csv_Check.txt")
         Assert.Contains("# JA3CCC          2024-01-06 10:16U 15M   SSB", check)
         Assert.Contains("  JA3CCC          2024-01-06 10:00U ", check)
+        Assert.Equal(3, check.Split({vbLf}, StringSplitOptions.None).Count(Function(x) x.StartsWith("#")))
     End Sub
 
     <Fact>
