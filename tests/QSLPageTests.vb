@@ -13,7 +13,15 @@ Public Class QSLPageTests
         Dim server As Process = Process.Start("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LoTWServer.exe") & """ " & port & " """ & d & "/qsls.csv""")
         Environment.SetEnvironmentVariable("LOTW2THW_LOTW_URL", "http://127.0.0.1:" & port)
         Try
-            Threading.Thread.Sleep(1500)
+            For n As Integer = 1 To 100   ' until the server listens, 10 seconds at most
+                Try
+                    Using c As New Net.Sockets.TcpClient("127.0.0.1", port)
+                    End Using
+                    Exit For
+                Catch ex As Net.Sockets.SocketException
+                    Threading.Thread.Sleep(100)
+                End Try
+            Next
             Dim f As New Form11
             f.Show()
             CloseDialogs(count:=2)
