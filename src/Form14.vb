@@ -567,7 +567,7 @@ Public Class Form14
 
 
         'csv
-        Using sr As New System.IO.StreamReader(filename, System.Text.Encoding.GetEncoding("SHIFT_JIS"))
+        Using sr As New System.IO.StreamReader(filename, System.Text.Encoding.Default)
             Dim cnt As Integer
             While sr.Peek() <> -1
 
@@ -1059,6 +1059,7 @@ Public Class Form14
             buf1 = DataGridView1.Item(16, i).Value
 
             If buf1 = "CFM" Then
+                DataGridView1.CurrentCell = DataGridView1.Item(16, i)
                 DataGridView1.FirstDisplayedScrollingRowIndex = Math.Max(i - 2, 0)
                 fp1 = i + 1
                 flag = 1
@@ -1090,6 +1091,7 @@ Public Class Form14
                 buf2 = DataGridView1.Item(17, i).Value.ToString
                 If Trim(buf2) <> "" Then
                     If i > 2 Then
+                        DataGridView1.CurrentCell = DataGridView1.Item(16, i)
                         DataGridView1.FirstDisplayedScrollingRowIndex = i - 2
                         fp1 = i + 1
                         flag = 1
@@ -1801,7 +1803,7 @@ Public Class Form14
     End Sub
 
     ''' <summary>
-    ''' Merges QSL_rcvd_Mark.csv (letter in column 0, replacement in column 2) into qsl_rcvd.csv.
+    ''' Merges QSL_Rcvd_Mark.csv (letter in column 0, replacement in column 2) into qsl_rcvd.csv.
     ''' </summary>
     Private Sub TooQSLrcvdmarkToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TooQSLrcvdmarkToolStripMenuItem.Click
         Dim j As Integer
@@ -1817,7 +1819,7 @@ Public Class Form14
         ListBox2.Items.Clear()
         ListBox3.Items.Clear()
 
-        in_file_disp = strPath & "QSL_rcvd_Mark.csv"
+        in_file_disp = strPath & "QSL_Rcvd_Mark.csv"
 
         If System.IO.File.Exists(in_file_disp) Then
             '**************************************************************************

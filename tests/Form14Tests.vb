@@ -16,6 +16,18 @@ Public Class Form14Tests
     End Sub
 
     <Fact>
+    Sub Analysis_shows_Japanese_names_and_QTHs_in_their_own_columns()
+        Dim d As String = NewLog()
+        Dim hdb() As String = File.ReadAllLines(d & "/Hamlog.hdb")
+        hdb(0) = hdb(0).Replace("Taro" & vbTab & "Tokyo" & vbTab, "山田" & vbTab & "静岡県浜松市" & vbTab & "via buro")
+        File.WriteAllLines(d & "/Hamlog.hdb", hdb)
+        With_Form14(Sub(f)
+                        f.Button2.PerformClick()
+                        Assert.Equal({"J  ", "山田", "静岡県浜松市", "via buro"}, Enumerable.Range(10, 4).Select(Function(k) f.DataGridView1.Item(k, 0).Value))
+                    End Sub)
+    End Sub
+
+    <Fact>
     Sub Match_marks_the_confirmed_records_and_writes_the_results()
         Dim d As String = NewLog()
         With_Form14(Sub(f)
@@ -63,6 +75,7 @@ Public Class Form14Tests
                         f.Button7.PerformClick()
                         Assert.Equal(Row + 1, fp1)
                         Assert.Equal(Row - 2, f.DataGridView1.FirstDisplayedScrollingRowIndex)
+                        Assert.Equal(Row, f.DataGridView1.CurrentCell.RowIndex)
                     End Sub)
     End Sub
 
@@ -97,13 +110,13 @@ Public Class Form14Tests
     End Sub
 
     <Fact>
-    Sub QSL_marks_are_taken_from_the_hdb_and_from_QSL_rcvd_Mark()
+    Sub QSL_marks_are_taken_from_the_hdb_and_from_QSL_Rcvd_Mark()
         Dim d As String = NewLog()
         File.WriteAllLines(d & "/qsl_rcvd.csv", {"Header,Header,Header", "X,CFM,Y"})
         With_Form14(Sub(f) f.FromhdbToolStripMenuItem.PerformClick())
         Assert.Equal({"Header,Header,Header", "N,CFM, ", "X,CFM,Y"}, File.ReadAllLines(d & "/qsl_rcvd.csv"))
 
-        File.WriteAllLines(d & "/QSL_rcvd_Mark.csv", {" Old, CFM, New", "N,CFM,L"})
+        File.WriteAllLines(d & "/QSL_Rcvd_Mark.csv", {" Old, CFM, New", "N,CFM,L"})
         With_Form14(Sub(f) f.TooQSLrcvdmarkToolStripMenuItem.PerformClick())
         Assert.Equal({"Header,Header,Header", "N,CFM,L", "X,CFM,Y"}, File.ReadAllLines(d & "/qsl_rcvd.csv"))
     End Sub
