@@ -252,89 +252,91 @@ Public Class Form10
 
         fileName1 = strPath & "lotwreport.adi"
         Dim sr As New System.IO.StreamReader(fileName1, System.Text.Encoding.Default)
-        fileName2 = strPath & "lotwreport.csv"
-        FileOpen(fileNo2, fileName2, OpenMode.Output)
-        fileName3 = strPath & "lotwreport_key.csv"
-        FileOpen(fileNo3, fileName3, OpenMode.Output)
-        fp3 = 0
-        buf4 = ""
+        Try
+            fileName2 = strPath & "lotwreport.csv"
+            FileOpen(fileNo2, fileName2, OpenMode.Output)
+            fileName3 = strPath & "lotwreport_key.csv"
+            FileOpen(fileNo3, fileName3, OpenMode.Output)
+            fp3 = 0
+            buf4 = ""
 
-        Do While sr.Peek() <> -1
-            tmp = sr.ReadLine()
-            ' Nothing before the ADIF header terminator is converted. The flag is never cleared,
-            ' so everything after the first "<eoh>" is treated as record data.
-            If InStr(tmp, "<eoh>") > 0 Then fp3 = 1
-            If fp3 = 1 Then
-                ' Both lines are written from the last values seen, so a record lacking a field
-                ' reuses the previous record's value.
-                If InStr(tmp, "<eor>") > 0 Then
-                    ' With the SUBMODE setting on, a record's SUBMODE is written as its mode.
-                    If SUBMODE_to_MODE = "Yes" And SUBMODE_adi <> "" Then
-                        buf4 = Replace(buf4, "," & MODE_adi & ",", "," & SUBMODE_adi & ",")
-                        MODE_adi = SUBMODE_adi
+            Do While sr.Peek() <> -1
+                tmp = sr.ReadLine()
+                ' Nothing before the ADIF header terminator is converted. The flag is never cleared,
+                ' so everything after the first "<eoh>" is treated as record data.
+                If InStr(tmp, "<eoh>") > 0 Then fp3 = 1
+                If fp3 = 1 Then
+                    ' Both lines are written from the last values seen, so a record lacking a field
+                    ' reuses the previous record's value.
+                    If InStr(tmp, "<eor>") > 0 Then
+                        ' With the SUBMODE setting on, a record's SUBMODE is written as its mode.
+                        If SUBMODE_to_MODE = "Yes" And SUBMODE_adi <> "" Then
+                            buf4 = Replace(buf4, "," & MODE_adi & ",", "," & SUBMODE_adi & ",")
+                            MODE_adi = SUBMODE_adi
+                        End If
+                        ' The station's own call is the sixth field; a record without one leaves it empty.
+                        PrintLine(fileNo2, buf4 & "," & APP_LoTW_OWNCALL_adi)
+                        APP_LoTW_OWNCALL_adi = ""
+                        SUBMODE_adi = ""
+                        ' "20M" becomes "20". Every uppercase M is removed, not only a trailing one.
+                        buf1 = Replace(BAND_adi, "M", "")
+                        ' Key line layout: call, date and time joined, band, mode. For example
+                        ' "JA1AA,201403121234,20,CW".
+                        buf3 = CALL_adi & "," & DATE_adi & TIME_adi & "," & buf1 & "," & MODE_adi
+                        PrintLine(fileNo3, buf3)
+                    ElseIf InStr(tmp, "<CALL:") > 0 Then
+                        str(0) = ">"
+                        RetString = tmp
+                        ' Splitting on ">" keeps the text after the tag, e.g. "<CALL:5>JA1AA" gives
+                        ' "JA1AA". Each field must be on its own line.
+                        AryString = RetString.Split(str, System.StringSplitOptions.None)
+                        CALL_adi = AryString(1)
+                        ' A CALL field starts a new CSV line, so CALL must precede the other fields in
+                        ' each record. Fields read before it are dropped.
+                        buf4 = CALL_adi & ","
+                    ElseIf InStr(tmp, "<BAND:") > 0 Then
+                        str(0) = ">"
+                        RetString = tmp
+                        AryString = RetString.Split(str, System.StringSplitOptions.None)
+                        BAND_adi = AryString(1)
+                        buf4 = buf4 & BAND_adi & ","
+                    ElseIf InStr(tmp, "<MODE:") > 0 Then
+                        str(0) = ">"
+                        RetString = tmp
+                        AryString = RetString.Split(str, System.StringSplitOptions.None)
+                        MODE_adi = AryString(1)
+                        buf4 = buf4 & MODE_adi & ","
+                    ElseIf InStr(tmp, "<APP_LoTW_OWNCALL:") > 0 Then
+                        APP_LoTW_OWNCALL_adi = tmp.Split(">"c)(1)
+                    ElseIf InStr(tmp, "<SUBMODE:") > 0 Then
+                        SUBMODE_adi = tmp.Split(">"c)(1)
+                    ElseIf InStr(tmp, "<APP_LoTW_MODEGROUP:") > 0 Then
+
+                    ElseIf InStr(tmp, "<QSO_DATE:") > 0 Then
+                        str(0) = ">"
+                        RetString = tmp
+                        AryString = RetString.Split(str, System.StringSplitOptions.None)
+                        DATE_adi = AryString(1)
+                        buf4 = buf4 & DATE_adi & ","
+                    ElseIf InStr(tmp, "<TIME_ON:") > 0 Then
+                        str(0) = ">"
+                        RetString = tmp
+                        AryString = RetString.Split(str, System.StringSplitOptions.None)
+                        ' TIME_ON "123456" is cut to "1234" (hours and minutes).
+                        TIME_adi = Microsoft.VisualBasic.Left(AryString(1), 4)
+                        buf4 = buf4 & TIME_adi
+
                     End If
-                    ' The station's own call is the sixth field; a record without one leaves it empty.
-                    PrintLine(fileNo2, buf4 & "," & APP_LoTW_OWNCALL_adi)
-                    APP_LoTW_OWNCALL_adi = ""
-                    SUBMODE_adi = ""
-                    ' "20M" becomes "20". Every uppercase M is removed, not only a trailing one.
-                    buf1 = Replace(BAND_adi, "M", "")
-                    ' Key line layout: call, date and time joined, band, mode. For example
-                    ' "JA1AA,201403121234,20,CW".
-                    buf3 = CALL_adi & "," & DATE_adi & TIME_adi & "," & buf1 & "," & MODE_adi
-                    PrintLine(fileNo3, buf3)
-                ElseIf InStr(tmp, "<CALL:") > 0 Then
-                    str(0) = ">"
-                    RetString = tmp
-                    ' Splitting on ">" keeps the text after the tag, e.g. "<CALL:5>JA1AA" gives
-                    ' "JA1AA". Each field must be on its own line.
-                    AryString = RetString.Split(str, System.StringSplitOptions.None)
-                    CALL_adi = AryString(1)
-                    ' A CALL field starts a new CSV line, so CALL must precede the other fields in
-                    ' each record. Fields read before it are dropped.
-                    buf4 = CALL_adi & ","
-                ElseIf InStr(tmp, "<BAND:") > 0 Then
-                    str(0) = ">"
-                    RetString = tmp
-                    AryString = RetString.Split(str, System.StringSplitOptions.None)
-                    BAND_adi = AryString(1)
-                    buf4 = buf4 & BAND_adi & ","
-                ElseIf InStr(tmp, "<MODE:") > 0 Then
-                    str(0) = ">"
-                    RetString = tmp
-                    AryString = RetString.Split(str, System.StringSplitOptions.None)
-                    MODE_adi = AryString(1)
-                    buf4 = buf4 & MODE_adi & ","
-                ElseIf InStr(tmp, "<APP_LoTW_OWNCALL:") > 0 Then
-                    APP_LoTW_OWNCALL_adi = tmp.Split(">"c)(1)
-                ElseIf InStr(tmp, "<SUBMODE:") > 0 Then
-                    SUBMODE_adi = tmp.Split(">"c)(1)
-                ElseIf InStr(tmp, "<APP_LoTW_MODEGROUP:") > 0 Then
-
-                ElseIf InStr(tmp, "<QSO_DATE:") > 0 Then
-                    str(0) = ">"
-                    RetString = tmp
-                    AryString = RetString.Split(str, System.StringSplitOptions.None)
-                    DATE_adi = AryString(1)
-                    buf4 = buf4 & DATE_adi & ","
-                ElseIf InStr(tmp, "<TIME_ON:") > 0 Then
-                    str(0) = ">"
-                    RetString = tmp
-                    AryString = RetString.Split(str, System.StringSplitOptions.None)
-                    ' TIME_ON "123456" is cut to "1234" (hours and minutes).
-                    TIME_adi = Microsoft.VisualBasic.Left(AryString(1), 4)
-                    buf4 = buf4 & TIME_adi
-
                 End If
-            End If
 
-        Loop
+            Loop
+        Finally
+            Rem テキストファイルを閉じる
+            sr.Close()
 
-        Rem テキストファイルを閉じる
-        sr.Close()
-
-        FileClose(fileNo2)
-        FileClose(fileNo3)
+            FileClose(fileNo2)
+            FileClose(fileNo3)
+        End Try
 
     End Sub
 

@@ -53,7 +53,7 @@ Public Class Form11
         Label7.Text = now_QSLs
         ' Each page holds 25 QSLs, and a partial last page needs one more fetch. For example, 50
         ' QSLs give 2 pages with remainder 0, so no extra page is needed.
-        shou = now_QSLs / 25
+        shou = now_QSLs \ 25
         amari = now_QSLs Mod 25
         If amari > 0 Then
             need_get_suu = shou + 1
@@ -131,8 +131,8 @@ Public Class Form11
     Private Sub WebBrowser1_DocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
         Try
             ' web_flag acts as a two-step switch: 7 ignores the next completed document (the query
-            ' page opened in Load or a page fetched by Button9/10), and 8 saves and parses the
-            ' current page. Any new Navigate call must set it first.
+            ' page opened in Load), and 8 saves and parses the current page. Any new Navigate call
+            ' must set it first.
             If web_flag = 7 Then
                 web_flag = 8
                 Exit Sub
@@ -248,6 +248,8 @@ Public Class Form11
     ''' </summary>
     Public Sub Button0_sub_1()
         Try
+            ' Button9/10 leave web_flag at 7, which would drop this fetch's first page.
+            web_flag = 8
             Timer1.Interval = 500
             Timer1.Enabled = True
             fp3 = 48
@@ -507,6 +509,7 @@ Public Class Form11
 
             Label12.Text = "QSLs 解析 終了"
         Catch ex As Exception
+            FileClose(fileNo2)
             MsgBox("例外が発生しました。" + vbCrLf + ex.Message)
         End Try
     End Sub

@@ -72,29 +72,34 @@ Public Class Form12
         Dim sr As New System.IO.StreamReader(disp_file_name, _
                                              System.Text.Encoding.Default)
 
+        ' The source's own header line is skipped; the header above takes its place.
+        tmp = sr.ReadLine()
         ' Each line needs at least five comma fields or indexing aff throws; fields 3 and 4 are
         ' YYYYMMDD and HHMM text, written as YYYY/MM/DD and HH:MMU.
-        Do While sr.Peek() <> -1
-            tmp = sr.ReadLine()
-            aff = tmp.Split(",")
-            buf1 = " " & aff(0)
-            tmp1 = Microsoft.VisualBasic.Left(aff(3), 4)
-            tmp2 = Mid(aff(3), 5, 2)
-            tmp3 = Microsoft.VisualBasic.Right(aff(3), 2)
-            buf2 = tmp1 & "/" & tmp2 & "/" & tmp3
-            buf2 = Microsoft.VisualBasic.Left(buf2, 10)
-            tmp4 = Microsoft.VisualBasic.Left(aff(4), 2)
-            tmp5 = Microsoft.VisualBasic.Right(aff(4), 2)
-            buf3 = tmp4 & ":" & tmp5 & "U"
-            buf4 = aff(1)
-            buf5 = aff(2)
-            ' Output order is callsign, date, time, band, mode, matching the header written above.
-            buf6 = buf1 & "," & buf2 & "," & buf3 & "," & buf4 & "," & buf5
-            PrintLine(fileNo4, buf6)
-        Loop
-        sr.Close()
+        Try
+            Do While sr.Peek() <> -1
+                tmp = sr.ReadLine()
+                aff = tmp.Split(",")
+                buf1 = " " & aff(0)
+                tmp1 = Microsoft.VisualBasic.Left(aff(3), 4)
+                tmp2 = Mid(aff(3), 5, 2)
+                tmp3 = Microsoft.VisualBasic.Right(aff(3), 2)
+                buf2 = tmp1 & "/" & tmp2 & "/" & tmp3
+                buf2 = Microsoft.VisualBasic.Left(buf2, 10)
+                tmp4 = Microsoft.VisualBasic.Left(aff(4), 2)
+                tmp5 = Microsoft.VisualBasic.Right(aff(4), 2)
+                buf3 = tmp4 & ":" & tmp5 & "U"
+                buf4 = aff(1)
+                buf5 = aff(2)
+                ' Output order is callsign, date, time, band, mode, matching the header written above.
+                buf6 = buf1 & "," & buf2 & "," & buf3 & "," & buf4 & "," & buf5
+                PrintLine(fileNo4, buf6)
+            Loop
+        Finally
+            sr.Close()
 
-        FileClose(fileNo4)
+            FileClose(fileNo4)
+        End Try
 
 
         DataGridView1.DefaultCellStyle.Font = New Font("MSゴシック", 9)

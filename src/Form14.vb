@@ -64,6 +64,7 @@ Public Class Form14
         If Trim(hamlogpath) = "" Then   '環境設定されていないときの処理
             Dim result As DialogResult = MessageBox.Show("Hamlog.hdb のフルパスをメニューの [ 環境設定 ] にて設定して下さい。")
             Application.Exit()
+            Exit Sub
 
         End If
 
@@ -73,6 +74,7 @@ Public Class Form14
             mesg = hamlogpath & "　がありません"
             Dim result As DialogResult = MessageBox.Show(mesg)
             Application.Exit()
+            Exit Sub
 
         End If
 
@@ -149,6 +151,13 @@ Public Class Form14
         End With
         Label2.Top = ProgressBar1.Top
 
+    End Sub
+
+    ''' <summary>
+    ''' Closing the window without 戻る closes the log too, so the next Load can open it again.
+    ''' </summary>
+    Private Sub Form14_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        FileClose(fileNo14)
     End Sub
 
     Private Sub BackToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackToolStripMenuItem.Click
@@ -1090,13 +1099,11 @@ Public Class Form14
             If buf1 = "CFM" Then
                 buf2 = DataGridView1.Item(17, i).Value.ToString
                 If Trim(buf2) <> "" Then
-                    If i > 2 Then
-                        DataGridView1.CurrentCell = DataGridView1.Item(16, i)
-                        DataGridView1.FirstDisplayedScrollingRowIndex = i - 2
-                        fp1 = i + 1
-                        flag = 1
-                        Exit For
-                    End If
+                    DataGridView1.CurrentCell = DataGridView1.Item(16, i)
+                    DataGridView1.FirstDisplayedScrollingRowIndex = Math.Max(i - 2, 0)
+                    fp1 = i + 1
+                    flag = 1
+                    Exit For
                 End If
             End If
         Next i

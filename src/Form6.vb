@@ -78,42 +78,45 @@ Public Class Form6
         fileName1 = disp_file_name
         ' Encoding.Default is the system ANSI code page, not UTF-8.
         Dim ssr As StreamReader = New StreamReader(fileName1, System.Text.Encoding.Default)
-        Do While ssr.Peek <> -1
-            tmp = ssr.ReadLine
+        Try
+            Do While ssr.Peek <> -1
+                tmp = ssr.ReadLine
 
-            ReDim ts(0)
-            ts(0) = ","
+                ReDim ts(0)
+                ts(0) = ","
 
-            ' 読み込んだ1行をカンマで分割する
-            s = tmp                                          '1行読み込んで 
-            ' Every line must split into at least five fields, or dd(3) and dd(4) throw and the
-            ' output file is left open.
-            dd = s.Split(ts, StringSplitOptions.None)     ' を dd(0)〜dd(4)に分割
+                ' 読み込んだ1行をカンマで分割する
+                s = tmp                                          '1行読み込んで 
+                ' Every line must split into at least five fields, or dd(3) and dd(4) throw; the
+                ' reader and the output file are closed either way.
+                dd = s.Split(ts, StringSplitOptions.None)     ' を dd(0)〜dd(4)に分割
 
-            buf1 = " " & dd(0)                              'buf1 = 識別
-            '
-            tmp1 = Strings.Left(dd(3), 4)                           'csvデータでは文字列配置:20100506 13:59
-            tmp2 = Mid(dd(3), 5, 2)
-            tmp3 = Strings.Right(dd(3), 2)
-            buf2 = tmp1 & "/" & tmp2 & "/" & tmp3           'buf2 = 年/月/日
-            ' The result is at most 10 characters, matching the Left(..., 10) applied to the date
-            ' cell later.
-            buf2 = Strings.Left(buf2, 10)
-            '
-            tmp4 = Strings.Left(dd(4), 2)                           'csvデータでは文字列配置:0105
-            tmp5 = Strings.Right(dd(4), 2)
-            buf3 = tmp4 & ":" & tmp5 & "U"                  'buf3 = 時刻
-            '
-            buf4 = dd(1)                                    'buf4 = band 
-            buf5 = dd(2)                                    'buf5 = Mode 
+                buf1 = " " & dd(0)                              'buf1 = 識別
+                '
+                tmp1 = Strings.Left(dd(3), 4)                           'csvデータでは文字列配置:20100506 13:59
+                tmp2 = Mid(dd(3), 5, 2)
+                tmp3 = Strings.Right(dd(3), 2)
+                buf2 = tmp1 & "/" & tmp2 & "/" & tmp3           'buf2 = 年/月/日
+                ' The result is at most 10 characters, matching the Left(..., 10) applied to the date
+                ' cell later.
+                buf2 = Strings.Left(buf2, 10)
+                '
+                tmp4 = Strings.Left(dd(4), 2)                           'csvデータでは文字列配置:0105
+                tmp5 = Strings.Right(dd(4), 2)
+                buf3 = tmp4 & ":" & tmp5 & "U"                  'buf3 = 時刻
+                '
+                buf4 = dd(1)                                    'buf4 = band 
+                buf5 = dd(2)                                    'buf5 = Mode 
 
-            buf6 = buf1 & "," & buf2 & "," & buf3 & "," & buf4 & "," & buf5
-            PrintLine(fileNo4, buf6)
+                buf6 = buf1 & "," & buf2 & "," & buf3 & "," & buf4 & "," & buf5
+                PrintLine(fileNo4, buf6)
 
-        Loop
-        ssr.Close()
-        '   Close ...
-        FileClose(fileNo4)
+            Loop
+        Finally
+            ssr.Close()
+            '   Close ...
+            FileClose(fileNo4)
+        End Try
 
         'dataGridview表示
         Me.DataGridView1.DefaultCellStyle.Font = New System.Drawing.Font("MSゴシック", 9)

@@ -78,7 +78,7 @@ Public Class Form60
         DataGridView1.RowHeadersVisible = False
         DataGridView1.RowTemplate.HeaderCell = New dgvRowHeaderCell()
         For i As Long = 0 To DataGridView1.ColumnCount - 1
-            DataGridView1.Columns(aaa).HeaderCell = New dgvColumnHeaderCell()
+            DataGridView1.Columns(CInt(i)).HeaderCell = New dgvColumnHeaderCell()
         Next i
         Dim style As DataGridViewCellStyle = DataGridView1.ColumnHeadersDefaultCellStyle
         style.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -93,7 +93,7 @@ Public Class Form60
             table.Columns.Add(New DataColumn(" " & name(aa), GetType(String)))
         Next aa
         '///// CSV を読み出して表示
-        Using parser As New Microsoft.VisualBasic.FileIO.TextFieldParser(fileName, System.Text.Encoding.GetEncoding("UTF-8")) 'CSVファイルのパスを入れる
+        Using parser As New Microsoft.VisualBasic.FileIO.TextFieldParser(fileName, System.Text.Encoding.Default) 'CSVファイルのパスを入れる
 
             parser.TextFieldType = Microsoft.VisualBasic.FileIO.FieldType.Delimited 'デリミタのタイプを指定
             parser.SetDelimiters(",") 'デリミタを指定
@@ -130,11 +130,11 @@ Public Class Form60
     ''CSVファイルを出力するメソッド
     '------------------------------------------------------------
     Private Sub CsvFileSave(ByVal SaveFileName As String)
-        ' Values are written unquoted, with quote marks removed and spaces trimmed. A comma typed
-        ' inside a cell becomes an extra field when the file is read back.
+        ' Values are written with quote marks removed and spaces trimmed. A value holding a comma
+        ' is put in quotes, so it reads back as one field.
         Dim strFilePath As String = SaveFileName
         'CSVファイルを作成
-        Using objStreamWriter As New StreamWriter(strFilePath, False, System.Text.Encoding.GetEncoding("SHIFT_JIS"))
+        Using objStreamWriter As New StreamWriter(strFilePath, False, System.Text.Encoding.Default)
             'ヘッダを書き込む処理--------------------------------------------
             Dim strHed As String = ""
             Dim strDelimiter As String = ","
@@ -171,6 +171,7 @@ Public Class Form60
                             strBuff = strBuff.Replace(Chr(34), "")
                             strBuff = Trim(strBuff)
                         End If
+                        If strBuff.IndexOf(","c) > -1 Then strBuff = Chr(34) & Trim(strBuff) & Chr(34)
                         If intColumnNo = .Columns.Count - 1 Then
                             strBuff = Trim(strBuff)
                             strHed = Trim(strHed)

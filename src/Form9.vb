@@ -75,37 +75,39 @@ Public Class Form9
         Dim objReader As New System.IO.StreamReader(fileName1, System.Text.Encoding.Default)
 
         'ファイルの終端まで繰り返し
-        Do While objReader.Peek() <> -1
-            'ファイルを 1 行ずつ読み込む()
-            tmp = objReader.ReadLine()
+        Try
+            Do While objReader.Peek() <> -1
+                'ファイルを 1 行ずつ読み込む()
+                tmp = objReader.ReadLine()
 
-            'カンマ区切りで出力
-            Dim astr1()
-            ' Input fields are callsign, band, mode, yyyymmdd date and hhmm time. A line with
-            ' fewer than five fields throws here.
-            astr1 = Split(tmp, ",")
-            buf1 = " " & astr1(0)
-            tmp1 = Strings.Left(astr1(3), 4)
-            tmp2 = Mid(astr1(3), 5, 2)
-            tmp3 = Strings.Right(astr1(3), 2)
-            ' For example, "20100829" becomes "2010/08/29" and "1234" becomes "12:34U".
-            buf2 = tmp1 & "/" & tmp2 & "/" & tmp3
-            buf2 = Strings.Left(buf2, 10)
-            tmp4 = Strings.Left(astr1(4), 2)
-            tmp5 = Strings.Right(astr1(4), 2)
-            buf3 = tmp4 & ":" & tmp5 & "U"
-            buf4 = astr1(1)
-            buf5 = astr1(2)
-            ' Output order is callsign, date, time, band, mode, which must match the header line
-            ' above.
-            buf6 = buf1 & "," & buf2 & "," & buf3 & "," & buf4 & "," & buf5
-            PrintLine(fileNo4, buf6)
-        Loop
+                'カンマ区切りで出力
+                Dim astr1()
+                ' Input fields are callsign, band, mode, yyyymmdd date and hhmm time. A line with
+                ' fewer than five fields throws here.
+                astr1 = Split(tmp, ",")
+                buf1 = " " & astr1(0)
+                tmp1 = Strings.Left(astr1(3), 4)
+                tmp2 = Mid(astr1(3), 5, 2)
+                tmp3 = Strings.Right(astr1(3), 2)
+                ' For example, "20100829" becomes "2010/08/29" and "1234" becomes "12:34U".
+                buf2 = tmp1 & "/" & tmp2 & "/" & tmp3
+                buf2 = Strings.Left(buf2, 10)
+                tmp4 = Strings.Left(astr1(4), 2)
+                tmp5 = Strings.Right(astr1(4), 2)
+                buf3 = tmp4 & ":" & tmp5 & "U"
+                buf4 = astr1(1)
+                buf5 = astr1(2)
+                ' Output order is callsign, date, time, band, mode, which must match the header line
+                ' above.
+                buf6 = buf1 & "," & buf2 & "," & buf3 & "," & buf4 & "," & buf5
+                PrintLine(fileNo4, buf6)
+            Loop
+        Finally
+            'ファイルを閉じる
+            objReader.Close()
 
-        'ファイルを閉じる
-        objReader.Close()
-
-        FileClose(fileNo4)
+            FileClose(fileNo4)
+        End Try
 
         '------------------------------------------------------------------
         DataGridView1.DefaultCellStyle.Font = New Font("MSゴシック", 9)

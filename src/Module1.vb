@@ -84,7 +84,7 @@ Module Module1
     Public Function FindWindow(ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
     End Function
 
-    Declare Sub Sleep Lib "kernel32" (ByVal milliseconds As Long)
+    Declare Sub Sleep Lib "kernel32" (ByVal milliseconds As Integer)
 
 
     ''' <summary>

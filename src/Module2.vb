@@ -141,10 +141,12 @@ Module Module2
             ttmp = ttmp & tmp & ","
         Next k
 
-        ' Field 16 only has quotes and commas replaced; its line breaks are kept as read. Field 15
-        ' is never read.
+        ' Field 16 is cleaned the same way. Field 15 is never read.
         THWVB_ReadBuffer(readbuffer, 1000, Th1, 16)
         tmp = readbuffer.ToString
+        tmp = Replace(tmp, vbCrLf, "")
+        tmp = Replace(tmp, vbCr, "")
+        tmp = Replace(tmp, vbLf, "")
         tmp = Replace(tmp, """", "'")
         tmp = Replace(tmp, ",", ".")
 
@@ -307,85 +309,86 @@ Module Module2
         fp3 = 0
         ' Each line needs at least six comma fields and a date and time that DateTime.Parse
         ' accepts; otherwise an exception ends the loop.
-        Do While (reader.Peek() <> -1)
+        Try
+            Do While (reader.Peek() <> -1)
 
-            lotw_tmp = reader.ReadLine()
-            Dim buf_ary() As String = lotw_tmp.Split(New String() {","}, StringSplitOptions.None)
-            buf = buf_ary(3)
-            buf1 = Left(buf, 4)
-            buf2 = Mid(buf, 5, 2)
-            buf3 = Right(buf, 2)
+                lotw_tmp = reader.ReadLine()
+                Dim buf_ary() As String = lotw_tmp.Split(New String() {","}, StringSplitOptions.None)
+                buf = buf_ary(3)
+                buf1 = Left(buf, 4)
+                buf2 = Mid(buf, 5, 2)
+                buf3 = Right(buf, 2)
 
-            buf = buf_ary(4)
-            buf4 = Left(buf, 2)
-            buf5 = Right(buf, 2)
+                buf = buf_ary(4)
+                buf4 = Left(buf, 2)
+                buf5 = Right(buf, 2)
 
-            tmp = buf_ary(5)
+                tmp = buf_ary(5)
 
-            If InStr(tmp, "/") > 0 Then
-                Dim buf7() As String = tmp.Split(New String() {"/"}, StringSplitOptions.None)
-                tmp1 = "%/" & buf7(1)
-            Else
-                tmp1 = ""
-            End If
+                If InStr(tmp, "/") > 0 Then
+                    Dim buf7() As String = tmp.Split(New String() {"/"}, StringSplitOptions.None)
+                    tmp1 = "%/" & buf7(1)
+                Else
+                    tmp1 = ""
+                End If
 
-            lbuf1 = buf1 & "/" & buf2 & "/" & buf3 & " " & buf4 & ":" & buf5
+                lbuf1 = buf1 & "/" & buf2 & "/" & buf3 & " " & buf4 & ":" & buf5
 
-            ' The window runs 15 minutes either side of the LoTW time, and AddMinutes carries
-            ' across day, month and year ends, so a time of 00:10 gives a start of 23:55 on the
-            ' previous day.
-            dt_mae = DateTime.Parse(lbuf1)
-            dt_mae = dt_mae.AddMinutes(-15)
-            lbuf2 = dt_mae.ToString("yyyy/MM/dd HH:mm")
-            ' Left 10 and Mid 12, 5 rely on the 16-character "yyyy/MM/dd HH:mm" form above; with
-            ' separators removed, the start and end keys are 12 digits, yyyymmddhhmm.
-            lotw_ymd_utc_mae = Left(lbuf2, 10)
-            lotw_hhmm_utc_mae = Mid(lbuf2, 12, 5)
+                ' The window runs 15 minutes either side of the LoTW time, and AddMinutes carries
+                ' across day, month and year ends, so a time of 00:10 gives a start of 23:55 on the
+                ' previous day.
+                dt_mae = DateTime.Parse(lbuf1)
+                dt_mae = dt_mae.AddMinutes(-15)
+                lbuf2 = dt_mae.ToString("yyyy/MM/dd HH:mm")
+                ' Left 10 and Mid 12, 5 rely on the 16-character "yyyy/MM/dd HH:mm" form above; with
+                ' separators removed, the start and end keys are 12 digits, yyyymmddhhmm.
+                lotw_ymd_utc_mae = Left(lbuf2, 10)
+                lotw_hhmm_utc_mae = Mid(lbuf2, 12, 5)
 
-            lotw_ymd_utc_mae = Replace(lotw_ymd_utc_mae, "/", "")
-            lotw_hhmm_utc_mae = Replace(lotw_hhmm_utc_mae, ":", "")
+                lotw_ymd_utc_mae = Replace(lotw_ymd_utc_mae, "/", "")
+                lotw_hhmm_utc_mae = Replace(lotw_hhmm_utc_mae, ":", "")
 
-            dt_ato = DateTime.Parse(lbuf1)
-            dt_ato = dt_ato.AddMinutes(15)
-            lbuf3 = dt_ato.ToString("yyyy/MM/dd HH:mm")
-            lotw_ymd_utc_ato = Left(lbuf3, 10)
-            lotw_hhmm_utc_ato = Mid(lbuf3, 12, 5)
+                dt_ato = DateTime.Parse(lbuf1)
+                dt_ato = dt_ato.AddMinutes(15)
+                lbuf3 = dt_ato.ToString("yyyy/MM/dd HH:mm")
+                lotw_ymd_utc_ato = Left(lbuf3, 10)
+                lotw_hhmm_utc_ato = Mid(lbuf3, 12, 5)
 
-            lotw_ymd_utc_ato = Replace(lotw_ymd_utc_ato, "/", "")
-            lotw_hhmm_utc_ato = Replace(lotw_hhmm_utc_ato, ":", "")
+                lotw_ymd_utc_ato = Replace(lotw_ymd_utc_ato, "/", "")
+                lotw_hhmm_utc_ato = Replace(lotw_hhmm_utc_ato, ":", "")
 
-            buf1 = buf_ary(0)
-            buf2 = buf_ary(1)
-            buf3 = buf_ary(3) & buf_ary(4)
-            buf4 = lotw_ymd_utc_mae & lotw_hhmm_utc_mae
-            buf5 = lotw_ymd_utc_ato & lotw_hhmm_utc_ato
-            buf6 = buf2 & "_" & buf_ary(2)
+                buf1 = buf_ary(0)
+                buf2 = buf_ary(1)
+                buf3 = buf_ary(3) & buf_ary(4)
+                buf4 = lotw_ymd_utc_mae & lotw_hhmm_utc_mae
+                buf5 = lotw_ymd_utc_ato & lotw_hhmm_utc_ato
+                buf6 = buf2 & "_" & buf_ary(2)
 
-            lotw_call_ary(fp3) = buf1
-            lotw_date_org_ary(fp3) = buf3
-            lotw_date_mae_ary(fp3) = buf4
-            lotw_date_ato_ary(fp3) = buf5
-            lotw_band_mode_ary(fp3) = buf6
+                lotw_call_ary(fp3) = buf1
+                lotw_date_org_ary(fp3) = buf3
+                lotw_date_mae_ary(fp3) = buf4
+                lotw_date_ato_ary(fp3) = buf5
+                lotw_band_mode_ary(fp3) = buf6
 
-            PrintLine(fileNo2, buf1 & "," & _
-            buf3 & "," & _
-            buf4 & "," & _
-            buf5 & "," & _
-            buf6 & "," & _
-            tmp1)
-            ' Value runs from 1 to the number of lines read, so reading more lines than
-            ' count_file_rec counted would exceed Maximum and throw.
-            Form4.ProgressBar1.Value = fp3 + 1
-            fp3 = fp3 + 1
-        Loop
-
-        reader.Close()
+                PrintLine(fileNo2, buf1 & "," & _
+                buf3 & "," & _
+                buf4 & "," & _
+                buf5 & "," & _
+                buf6 & "," & _
+                tmp1)
+                ' Value runs from 1 to the number of lines read, so reading more lines than
+                ' count_file_rec counted would exceed Maximum and throw.
+                Form4.ProgressBar1.Value = fp3 + 1
+                fp3 = fp3 + 1
+            Loop
+        Finally
+            reader.Close()
+            FileClose(fileNo2)
+        End Try
 
         lotw_ary_rec = fp3 - 1
 
         Form4.ProgressBar1.Value = 1
-
-        FileClose(fileNo2)
 
     End Sub
     Public Sub make_hdb_key_ary_sub()

@@ -102,8 +102,13 @@ Public Class Form14Tests
     <Fact>
     Sub Display_only_shows_the_last_analysis()
         NewLog()
-        With_Form14(Sub(f) f.Button2.PerformClick())
+        ' Closed by the window's close button, not 戻る: the next Form14 opens its log again.
+        Dim first As New Form14
+        first.Show()
+        first.Button2.PerformClick()
+        first.Close()
         With_Form14(Sub(f)
+                        Assert.Contains("lotwreport.csv", f.Text)   ' its Load ran to the end
                         f.Button9.PerformClick()
                         Assert.Equal("K1EEE", f.DataGridView1.Item(1, Row + 4).Value)
                     End Sub)
@@ -133,14 +138,15 @@ Public Class Form14Tests
         editor.Button1.PerformClick()
         editor.DataGridView1.Item(0, 0).Value = "N"
         editor.DataGridView1.Item(1, 0).Value = "CFM"
-        editor.DataGridView1.Item(2, 0).Value = "L"
+        editor.DataGridView1.Item(2, 0).Value = "L,M"
         editor.DataGridView1.CurrentCell = editor.DataGridView1.Item(0, 1)
         editor.Button2.PerformClick()
         CloseDialogs()
         editor.SAVEToolStripMenuItem.PerformClick()
+        Assert.Equal("  L,M", editor.DataGridView1.Item(2, 0).Value)
         editor.Close()
         main.Close()
-        Assert.Equal({" Old, CFM, New", "N,CFM,L"}, File.ReadAllLines(d & "/QSL_Rcvd_Mark.csv"))
+        Assert.Equal({" Old, CFM, New", "N,CFM,""L,M"""}, File.ReadAllLines(d & "/QSL_Rcvd_Mark.csv"))
         Assert.Single(Directory.GetFiles(d & "/JA9XYZ/Backup_QSL_Rcvd_Mark"))
         Assert.Equal("Yes", GetIni("QSL_mark", "edit_QSL_mark", "", strPath & "LoTW2Thw.ini"))
     End Sub

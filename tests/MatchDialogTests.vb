@@ -20,6 +20,7 @@ Public Class MatchDialogTests
         f.MatchToolStripMenuItem.PerformClick()
         f.Close()
         Assert.Equal(HamlogData.Report.Where(Function(x, n) n <> 3), File.ReadAllLines(d & "/newadd_lotwreport.csv"))
+        Assert.EndsWith(",20M_FT8,%/1", File.ReadAllLines(d & "/lotw_key_ary.csv")(0))
         Assert.Equal({"000006", "000007", "000008", "000010"}, File.ReadAllLines(d & "/hdb_key_ary.csv").Select(Function(x) Strings.Left(x, 6)))
         Assert.Equal({"No,Callsign,Date,Time,Band,Mode,QSL,CFM,New", "000006,JA1AAA,2024/01/05,12:30U,20M,FT8,J N,CFM,J L",
                       "000007,JA2BBB,2024/01/05,12:45U,40M,CW,J N,CFM,J L"}, File.ReadAllLines(d & "/Match_OK_hdb.csv"))

@@ -24,6 +24,10 @@ Public Class QSLPageTests
             Next
             Dim f As New Form11
             f.Show()
+            CloseDialogs()
+            f.Button4.PerformClick()   ' no pages yet: the error is shown and the file it opened is closed
+            FileOpen(fileNo2, d & "/QSLs/Page_1.txt", OpenMode.Append)
+            FileClose(fileNo2)
             CloseDialogs(count:=2)
             f.Button9.PerformClick()
             f.Button10.PerformClick()

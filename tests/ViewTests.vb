@@ -63,6 +63,10 @@ Public Class ViewTests
     Sub Need_update_view_shows_and_sorts_by_number()
         Dim f As Form12 = Open_view(Of Form12)(Function(x) x.NeedupdatehdbcsvToolStripMenuItem, "need_update_hdb.csv")
         Assert.Equal(" JA2BBB", f.DataGridView1.Item(1, 0).Value)
+        ' The _0 copy gets its own header line and the data lines only.
+        Dim copy() As String = File.ReadAllLines(strPath & "all_hdb\need_update_hdb_0.csv")
+        Assert.Equal(3, copy.Length)
+        Assert.StartsWith(" 000007,", copy(1))
         f.NoToolStripMenuItem.PerformClick()
         Assert.Equal({" 000006", " 000007"}, Column(f.DataGridView1, 0))
         Assert.Equal({" CFM", " CFM"}, Column(f.DataGridView1, 7))
