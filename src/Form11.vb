@@ -199,15 +199,15 @@ Public Class Form11
     Public Sub Button0_sub()
         tmp2 = "https://lotw.arrl.org/lotwuser/qsos?qso_page=" & page & "&awg_id=&ac_acct="
         Dim strURL As String
-        ' This local strPath hides the shared folder path inside this method. Here it holds the
-        ' target .htm file, built from tbuf, which the caller must have set for the current page.
-        Dim strPath As String
+        ' The target .htm file is built from tbuf, which the caller must have set for the current
+        ' page.
+        Dim savePath As String
         Dim result As Integer
-        strPath = tbuf & "Page_" & page & ".htm"
+        savePath = tbuf & "Page_" & page & ".htm"
         strURL = tmp2
         ' URLDownloadToFile returns 0 on success. The text files are produced only then, so a
         ' failed page leaves the previous _1/_2 files in place.
-        result = URLDownloadToFile(0, strURL, strPath, 0, 0)
+        result = URLDownloadToFile(0, strURL, savePath, 0, 0)
         System.Threading.Thread.Sleep(1000)
         If (result = 0) Then
             Button1_sub_2()

@@ -55,7 +55,7 @@ Public Class Form12
 
         Dim strFolder As String
 
-        Dim aff(100) As String
+        Dim itemAry(100) As String
         Dim datagridcolumn() As DataGridViewTextBoxColumn
 
         fileName4 = strPath & disp_file_name_0
@@ -74,23 +74,23 @@ Public Class Form12
 
         ' The source's own header line is skipped; the header above takes its place.
         tmp = sr.ReadLine()
-        ' Each line needs at least five comma fields or indexing aff throws; fields 3 and 4 are
-        ' YYYYMMDD and HHMM text, written as YYYY/MM/DD and HH:MMU.
+        ' Each line needs at least five comma fields or indexing itemAry throws; fields 3 and 4
+        ' are YYYYMMDD and HHMM text, written as YYYY/MM/DD and HH:MMU.
         Try
             Do While sr.Peek() <> -1
                 tmp = sr.ReadLine()
-                aff = tmp.Split(",")
-                buf1 = " " & aff(0)
-                tmp1 = Microsoft.VisualBasic.Left(aff(3), 4)
-                tmp2 = Mid(aff(3), 5, 2)
-                tmp3 = Microsoft.VisualBasic.Right(aff(3), 2)
+                itemAry = tmp.Split(",")
+                buf1 = " " & itemAry(0)
+                tmp1 = Microsoft.VisualBasic.Left(itemAry(3), 4)
+                tmp2 = Mid(itemAry(3), 5, 2)
+                tmp3 = Microsoft.VisualBasic.Right(itemAry(3), 2)
                 buf2 = tmp1 & "/" & tmp2 & "/" & tmp3
                 buf2 = Microsoft.VisualBasic.Left(buf2, 10)
-                tmp4 = Microsoft.VisualBasic.Left(aff(4), 2)
-                tmp5 = Microsoft.VisualBasic.Right(aff(4), 2)
+                tmp4 = Microsoft.VisualBasic.Left(itemAry(4), 2)
+                tmp5 = Microsoft.VisualBasic.Right(itemAry(4), 2)
                 buf3 = tmp4 & ":" & tmp5 & "U"
-                buf4 = aff(1)
-                buf5 = aff(2)
+                buf4 = itemAry(1)
+                buf5 = itemAry(2)
                 ' Output order is callsign, date, time, band, mode, matching the header written above.
                 buf6 = buf1 & "," & buf2 & "," & buf3 & "," & buf4 & "," & buf5
                 PrintLine(fileNo4, buf6)
@@ -109,7 +109,7 @@ Public Class Form12
 
         Dim adapter As OleDb.OleDbDataAdapter
 
-        Dim man_glb_list_connect As New OleDb.OleDbConnection
+        Dim connection As New OleDb.OleDbConnection
 
         Dim strFname As String
 
@@ -124,14 +124,14 @@ Public Class Form12
 
         ' The Jet text driver takes the folder as the data source and the file name as the table;
         ' IMEX=1 reads mixed columns as text.
-        With man_glb_list_connect
+        With connection
             .ConnectionString = _
            "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strFolder & _
             ";Extended Properties=""Text;HDR=YES;IMEX=1;FMT=Delimited"""
         End With
         adapter = New OleDb.OleDbDataAdapter( _
                "SELECT * FROM " & strFname, _
-               man_glb_list_connect)
+               connection)
 
         '今回使用するテーブル・レコードを記録するオブジェクト（テーブルのコピー）
         Dim store As DataSet

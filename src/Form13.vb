@@ -25,7 +25,7 @@ Public Class Form13
     ''' <summary>
     ''' Top 40 keeps the box below the 26-pixel menu strip; a 450-wide window gives a 420-wide box.
     ''' </summary>
-    Private Sub Form12_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Resize
+    Private Sub Form13_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Resize
         With TextBox1
             .Top = 40
             .Width = Me.Width - 30

@@ -1308,7 +1308,7 @@ Public Class Form14
     Private Sub Match_NG_check2()
         Dim i As Integer
 
-        Dim space16 As String = New String(" ", 20)
+        Dim space20 As String = New String(" ", 20)
 
 
         Label1.Text = "最終処理中．．．．"
@@ -1365,14 +1365,14 @@ Public Class Form14
 
             ' Fields are cut to fixed widths (call 16, band 6, mode 6) so the check file lines up
             ' in columns.
-            l_call = Microsoft.VisualBasic.Left(tmp0 & space16, 16)
+            l_call = Microsoft.VisualBasic.Left(tmp0 & space20, 16)
 
             l_band = Match_NG_lotw_csv_ary(i, 3)
 
-            l_band = Microsoft.VisualBasic.Left(l_band & space16, 6)
+            l_band = Microsoft.VisualBasic.Left(l_band & space20, 6)
 
             l_mode = Match_NG_lotw_csv_ary(i, 4)
-            l_mode = Microsoft.VisualBasic.Left(l_mode & space16, 6)
+            l_mode = Microsoft.VisualBasic.Left(l_mode & space20, 6)
 
             tmp2 = Match_NG_lotw_csv_ary(i, 1)
             tmp3 = Match_NG_lotw_csv_ary(i, 2)
@@ -1410,10 +1410,10 @@ Public Class Form14
 
                     h_mode = hdb_key_ary_csv_ary(k, 4)
 
-                    h_call = Microsoft.VisualBasic.Left(h_call & space16, 16)
-                    h_band = Microsoft.VisualBasic.Left(h_band & space16, 6)
+                    h_call = Microsoft.VisualBasic.Left(h_call & space20, 16)
+                    h_band = Microsoft.VisualBasic.Left(h_band & space20, 6)
 
-                    h_mode = Microsoft.VisualBasic.Left(h_mode & space16, 6)
+                    h_mode = Microsoft.VisualBasic.Left(h_mode & space20, 6)
                     h_date_org = buf2 & " " & buf3
                     h_date_org = Replace(h_date_org, "/", "-") & " "
 

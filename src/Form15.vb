@@ -29,10 +29,10 @@ Public Class Form15
 
         TextBox1.Clear()
         ' Encoding.Default reads the report in the system ANSI code page.
-        Dim quizcsv1 As New StreamReader(fileName1, Encoding.Default)
-        TextBox1.Text = quizcsv1.ReadToEnd()
+        Dim reader As New StreamReader(fileName1, Encoding.Default)
+        TextBox1.Text = reader.ReadToEnd()
 
-        quizcsv1.Close()
+        reader.Close()
         ' Puts the caret at the start so the report is shown from its first line.
         TextBox1.SelectionStart = 0
         Me.Text = " " & fileName1

@@ -76,11 +76,11 @@ Public Class Form7
                 "SELECT * FROM " & fn, con)
                 Dim ds As New DataSet()
                 da.Fill(ds)
-                Dim colmun(ds.Tables(0).Columns.Count - 1) As DataGridViewTextBoxColumn
+                Dim column(ds.Tables(0).Columns.Count - 1) As DataGridViewTextBoxColumn
                 Dim j As Integer
                 For j = 0 To ds.Tables(0).Columns.Count - 1
-                    colmun(j) = New DataGridViewTextBoxColumn
-                    DataGridView1.Columns.Insert(j, colmun(j))
+                    column(j) = New DataGridViewTextBoxColumn
+                    DataGridView1.Columns.Insert(j, column(j))
                     DataGridView1.Columns(j).HeaderText = ds.Tables(0).Columns(j).Caption
 
                 Next

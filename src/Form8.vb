@@ -37,7 +37,7 @@ Public Class Form8
         End Try
     End Sub
     Private Sub disp_csv()
-        Dim f_path As String = Nothing, f_name As String, rec_no As Integer, ncnt As Integer
+        Dim f_path As String = Nothing, f_name As String, col_no As Integer, ncnt As Integer
         DataGridView1.DefaultCellStyle.Font = New Font("MSゴシック", 9)
         DGVClear(DataGridView1)
 
@@ -64,29 +64,29 @@ Public Class Form8
 
             Using da
 
-                Dim dt As New DataSet
-                da.Fill(dt)
+                Dim ds As New DataSet
+                da.Fill(ds)
 
                 'ヘッダーテキストを設定する
-                Dim dtcol(dt.Tables(0).Columns.Count - 1) As DataGridViewTextBoxColumn ' Datagridview分宣言
-                For rec_no = 0 To (dt.Tables(0).Columns.Count - 1)
-                    dtcol(rec_no) = New DataGridViewTextBoxColumn()
-                    Me.DataGridView1.Columns.Insert(rec_no, dtcol(rec_no))
-                    DataGridView1.Columns(rec_no).HeaderText = dt.Tables(0).Columns(rec_no).Caption()
+                Dim dtcol(ds.Tables(0).Columns.Count - 1) As DataGridViewTextBoxColumn ' Datagridview分宣言
+                For col_no = 0 To (ds.Tables(0).Columns.Count - 1)
+                    dtcol(col_no) = New DataGridViewTextBoxColumn()
+                    Me.DataGridView1.Columns.Insert(col_no, dtcol(col_no))
+                    DataGridView1.Columns(col_no).HeaderText = ds.Tables(0).Columns(col_no).Caption()
                 Next
 
                 ' One row is always inserted, so an empty CSV still shows a single blank row.
                 Me.DataGridView1.Rows.Insert(0, 1)
                 Dim p As Integer = -1
 
-                For Each r As DataRow In dt.Tables(0).Rows
+                For Each r As DataRow In ds.Tables(0).Rows
                     p = p + 1
                     ' Row 0 already exists, so new rows are inserted only from the second data row
                     ' on.
                     If p > 0 Then
                         Me.DataGridView1.Rows.Insert(p, 1)
                     End If
-                    For j As Integer = 0 To dt.Tables(0).Columns.Count - 1
+                    For j As Integer = 0 To ds.Tables(0).Columns.Count - 1
 
                         ' Column 2 keeps only the text before the first space, e.g. "20 m" becomes
                         ' "20", with no leading space added.
@@ -105,7 +105,7 @@ Public Class Form8
                         End If
                     Next
                 Next
-                ncnt = dt.Tables(0).Columns.Count
+                ncnt = ds.Tables(0).Columns.Count
             End Using
         End Using
 

@@ -21,7 +21,7 @@ Public Class Form9
     Dim disp_file_name_0 As String
 
 
-    Private Sub Form9_Load_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form9_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Me.MinimizeBox = False   'disable  MinimizeBox
 

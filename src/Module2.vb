@@ -417,15 +417,15 @@ Module Module2
         Do While (reader.Peek() <> -1)
 
             tmp2 = reader.ReadLine()
-            Dim buf3() As String = tmp2.Split(New String() {","}, StringSplitOptions.None)
+            Dim buf_ary() As String = tmp2.Split(New String() {","}, StringSplitOptions.None)
 
             ' Columns 0, 1, 6, 7 and 8 are taken as record number, call, QSL, date key and
             ' band_mode.
-            hdb_number_ary(fp3) = buf3(0)
-            hdb_call_ary(fp3) = buf3(1)
-            hdb_date_org_ary(fp3) = buf3(7)
-            hdb_band_mode_ary(fp3) = buf3(8)
-            hdb_qsl_ary(fp3) = buf3(6)
+            hdb_number_ary(fp3) = buf_ary(0)
+            hdb_call_ary(fp3) = buf_ary(1)
+            hdb_date_org_ary(fp3) = buf_ary(7)
+            hdb_band_mode_ary(fp3) = buf_ary(8)
+            hdb_qsl_ary(fp3) = buf_ary(6)
 
             Form4.ProgressBar1.Value = fp3 + 1
             fp3 = fp3 + 1
@@ -470,13 +470,13 @@ Module Module2
         Do While (reader.Peek() <> -1)
 
             tmp2 = reader.ReadLine()
-            Dim buf3() As String = tmp2.Split(New String() {","}, StringSplitOptions.None)
+            Dim buf_ary() As String = tmp2.Split(New String() {","}, StringSplitOptions.None)
 
-            hdb_number_ary(fp3) = buf3(0)
-            hdb_call_ary(fp3) = buf3(1)
-            hdb_date_org_ary(fp3) = buf3(7)
-            hdb_band_mode_ary(fp3) = buf3(8)
-            hdb_qsl_ary(fp3) = buf3(6)
+            hdb_number_ary(fp3) = buf_ary(0)
+            hdb_call_ary(fp3) = buf_ary(1)
+            hdb_date_org_ary(fp3) = buf_ary(7)
+            hdb_band_mode_ary(fp3) = buf_ary(8)
+            hdb_qsl_ary(fp3) = buf_ary(6)
 
             Form4.ProgressBar1.Value = fp3 + 1
             fp3 = fp3 + 1
