@@ -137,10 +137,6 @@ Public Class Form11
                 web_flag = 8
                 Exit Sub
             ElseIf web_flag = 8 Then
-                Dim i As Integer = 0
-                Dim elm As HtmlElement = Nothing
-                Dim cnt As String = ""
-
                 ' The page number comes from the shared page variable, so the folder and file
                 ' match whatever page was last requested.
                 System.IO.Directory.CreateDirectory(strPath & "QSLs\htm\Page_" & page & "\")
@@ -352,8 +348,6 @@ Public Class Form11
                     tmp1 = Replace(tmp1, "target=_new>Details</A></TD>", "")
                     tmp1 = Replace(tmp1, "<TD noWrap>", "")
                     tmp1 = Replace(tmp1, "</TD>", "")
-                    tmp1 = Replace(tmp1, "", "")
-                    tmp1 = Replace(tmp1, "", "")
                     tmp1 = Trim(tmp1)
                     ' Rows that still contain a text input after cleanup are form fields, not QSL
                     ' data, and are skipped.
@@ -421,8 +415,6 @@ Public Class Form11
                 tmp1 = Replace(tmp1, "TARGET=_new>Details</A></TD>", "")
                 tmp1 = Replace(tmp1, "<TD NOWRAP>", "")
                 tmp1 = Replace(tmp1, "</TD>", "")
-                tmp1 = Replace(tmp1, "", "")
-                tmp1 = Replace(tmp1, "", "")
                 tmp1 = Trim(tmp1)
                 If InStr(tmp1, "<INPUT TYPE=text") = 0 Then
                     PrintLine(fileNo2, tmp1)
@@ -489,8 +481,6 @@ Public Class Form11
                         tmp1 = Replace(tmp1, "TARGET=_new>Details</A></TD>", "")
                         tmp1 = Replace(tmp1, "<TD NOWRAP>", "")
                         tmp1 = Replace(tmp1, "</TD>", "")
-                        tmp1 = Replace(tmp1, "", "")
-                        tmp1 = Replace(tmp1, "", "")
                         PrintLine(fileNo2, tmp1)
                     End If
                     If InStr(tmp1, "<A HREF=qsodetail") > 0 Then
@@ -609,9 +599,6 @@ Public Class Form11
                 ' holding a lowercase "<a href=" after cleanup are dropped.
                 tmp1 = Replace(tmp1, "</TD><TD>", ",")
                 tmp1 = Replace(tmp1, "</TD>", "")
-                tmp1 = Replace(tmp1, "", "")
-                tmp1 = Replace(tmp1, "", "")
-                tmp1 = Replace(tmp1, "", "")
                 If InStr(tmp1, "<a href=") = 0 Then
                     PrintLine(fileNo2, tmp1)
                 End If
@@ -708,9 +695,6 @@ Public Class Form11
                 tmp1 = Replace(tmp1, "</A></TD>", "")
                 tmp1 = Replace(tmp1, "</TD><TD>", ",")
                 tmp1 = Replace(tmp1, "</TD>", "")
-                tmp1 = Replace(tmp1, "", "")
-                tmp1 = Replace(tmp1, "", "")
-                tmp1 = Replace(tmp1, "", "")
                 If InStr(tmp1, "<a href=") = 0 Then
                     PrintLine(fileNo2, tmp1)
                 End If
