@@ -97,9 +97,9 @@ Public Class Form10
 
     Private Sub Button3_0_sub()
 
-        now_get_yyyy = ComboBox1.Text.ToString
-        now_get_mm = ComboBox2.Text.ToString
-        now_get_dd = ComboBox3.Text.ToString
+        now_get_yyyy = ComboBox1.Text
+        now_get_mm = ComboBox2.Text
+        now_get_dd = ComboBox3.Text
         Label1.Text = now_get_yyyy & "-" & now_get_mm & "-" & now_get_dd
 
     End Sub
@@ -143,12 +143,9 @@ Public Class Form10
             web_flag = 4
 
             If CheckBox1_Checked_str = "1" Then
-                Dim yyyy As String = ComboBox1.Text()
-                now_get_yyyy = yyyy
-                Dim mm As String = ComboBox2.Text()
-                now_get_mm = mm
-                Dim dd As String = ComboBox3.Text()
-                now_get_dd = dd
+                now_get_yyyy = ComboBox1.Text
+                now_get_mm = ComboBox2.Text
+                now_get_dd = ComboBox3.Text
                 get_date_before = now_get_yyyy & "-" & now_get_mm & "-" & now_get_dd
 
                 buf5 = get_date_before
@@ -247,7 +244,6 @@ Public Class Form10
 
         Dim str(0) As String
         Dim AryString As String()
-        Dim RetString As String
 
 
         fileName1 = strPath & "lotwreport.adi"
@@ -286,24 +282,21 @@ Public Class Form10
                         PrintLine(fileNo3, buf3)
                     ElseIf InStr(tmp, "<CALL:") > 0 Then
                         str(0) = ">"
-                        RetString = tmp
                         ' Splitting on ">" keeps the text after the tag, e.g. "<CALL:5>JA1AA" gives
                         ' "JA1AA". Each field must be on its own line.
-                        AryString = RetString.Split(str, System.StringSplitOptions.None)
+                        AryString = tmp.Split(str, System.StringSplitOptions.None)
                         CALL_adi = AryString(1)
                         ' A CALL field starts a new CSV line, so CALL must precede the other fields in
                         ' each record. Fields read before it are dropped.
                         buf4 = CALL_adi & ","
                     ElseIf InStr(tmp, "<BAND:") > 0 Then
                         str(0) = ">"
-                        RetString = tmp
-                        AryString = RetString.Split(str, System.StringSplitOptions.None)
+                        AryString = tmp.Split(str, System.StringSplitOptions.None)
                         BAND_adi = AryString(1)
                         buf4 = buf4 & BAND_adi & ","
                     ElseIf InStr(tmp, "<MODE:") > 0 Then
                         str(0) = ">"
-                        RetString = tmp
-                        AryString = RetString.Split(str, System.StringSplitOptions.None)
+                        AryString = tmp.Split(str, System.StringSplitOptions.None)
                         MODE_adi = AryString(1)
                         buf4 = buf4 & MODE_adi & ","
                     ElseIf InStr(tmp, "<APP_LoTW_OWNCALL:") > 0 Then
@@ -314,14 +307,12 @@ Public Class Form10
 
                     ElseIf InStr(tmp, "<QSO_DATE:") > 0 Then
                         str(0) = ">"
-                        RetString = tmp
-                        AryString = RetString.Split(str, System.StringSplitOptions.None)
+                        AryString = tmp.Split(str, System.StringSplitOptions.None)
                         DATE_adi = AryString(1)
                         buf4 = buf4 & DATE_adi & ","
                     ElseIf InStr(tmp, "<TIME_ON:") > 0 Then
                         str(0) = ">"
-                        RetString = tmp
-                        AryString = RetString.Split(str, System.StringSplitOptions.None)
+                        AryString = tmp.Split(str, System.StringSplitOptions.None)
                         ' TIME_ON "123456" is cut to "1234" (hours and minutes).
                         TIME_adi = Microsoft.VisualBasic.Left(AryString(1), 4)
                         buf4 = buf4 & TIME_adi

@@ -51,7 +51,6 @@ Public Class Form12
 
     Private Sub disp_csv()
         Dim i As Integer
-        Dim k(0) As Integer
 
         Dim strFolder As String
 
@@ -186,8 +185,7 @@ Public Class Form12
         ' This is roughly how many rows fit; with the designer height 247 and row height 20 it is
         ' 12.35 before conversion to fp.
         fp = DataGridView1.Height / DataGridView1.RowTemplate.Height
-        k(0) = fileNo4
-        FileClose(k)
+        FileClose(fileNo4)
 
         ' Nine column widths are set, so the file must yield at least nine columns or this throws.
         DataGridView1.Columns(0).Width = 50
@@ -261,9 +259,7 @@ Public Class Form12
             End If
         Loop
 
-        Dim s(0) As Integer
-        s(0) = FileNo
-        FileClose(s)
+        FileClose(FileNo)
 
     End Sub
     Private Sub save_posi_Form()
@@ -284,9 +280,7 @@ Public Class Form12
         PrintLine(fileNo5, "Form12_Left=" & Form12_Left)
         PrintLine(fileNo5, "Form12_Height=" & Form12_Height)
         PrintLine(fileNo5, "Form12_Width=" & Form12_Width)
-        Dim s(0) As Integer
-        s(0) = fileNo5
-        FileClose(s)
+        FileClose(fileNo5)
 
     End Sub
 

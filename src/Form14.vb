@@ -55,14 +55,14 @@ Public Class Form14
             Call ini.ini_read()
             If edit_QSL_mark = "" Then
 
-                Dim result As DialogResult = MessageBox.Show("メニューの [ QSL Mark ] よりＱＳＬ受領マークの編集をしてください。")
+                MessageBox.Show("メニューの [ QSL Mark ] よりＱＳＬ受領マークの編集をしてください。")
 
             End If
 
         End If
 
         If Trim(hamlogpath) = "" Then   '環境設定されていないときの処理
-            Dim result As DialogResult = MessageBox.Show("Hamlog.hdb のフルパスをメニューの [ 環境設定 ] にて設定して下さい。")
+            MessageBox.Show("Hamlog.hdb のフルパスをメニューの [ 環境設定 ] にて設定して下さい。")
             Application.Exit()
             Exit Sub
 
@@ -70,9 +70,7 @@ Public Class Form14
 
         If Not (System.IO.File.Exists(hamlogpath)) Then '環境設定されているがHamlog.hdbがないときの処理
 
-            Dim mesg As String
-            mesg = hamlogpath & "　がありません"
-            Dim result As DialogResult = MessageBox.Show(mesg)
+            MessageBox.Show(hamlogpath & "　がありません")
             Application.Exit()
             Exit Sub
 
@@ -887,11 +885,9 @@ Public Class Form14
                         'バンドとモードに分解
                         Dim delimStr3(0) As String
                         Dim bufAry1() As String
-                        Dim stmp As String
 
                         delimStr3(0) = "_"
-                        stmp = hdb_band_mode_ary(k)
-                        bufAry1 = stmp.Split(delimStr3, System.StringSplitOptions.None)
+                        bufAry1 = hdb_band_mode_ary(k).Split(delimStr3, System.StringSplitOptions.None)
 
                         ' hdb_band_mode_ary holds "band_mode", for example "40M_CW" giving "40M"
                         ' and "CW". A value without "_" leaves no bufAry1(1).
@@ -962,11 +958,9 @@ Public Class Form14
                 'バンドとモードに分解
                 Dim delimStr3(0) As String
                 Dim bufAry1() As String
-                Dim stmp As String
 
                 delimStr3(0) = "_"
-                stmp = lotw_band_mode_ary(j)
-                bufAry1 = stmp.Split(delimStr3, System.StringSplitOptions.None)
+                bufAry1 = lotw_band_mode_ary(j).Split(delimStr3, System.StringSplitOptions.None)
 
                 band = bufAry1(0)
                 mode = bufAry1(1)
@@ -1343,17 +1337,14 @@ Public Class Form14
 
             Dim jst1 As System.DateTimeOffset
             Dim utc1 As System.DateTimeOffset
-            Dim Utcdate_u1, tmpdate_u1, Utctime_u1 As String
+            Dim Utcdate_u1 As String
 
             Dim i_tmp2 As String
 
-            Dim Ajst As String
             Dim Abuf2 As String
-            Dim Autcdate_u2 As String
-            Dim Autctime_u2 As String
+            Dim jstdate_j2 As String
             Dim jst2 As System.DateTimeOffset
             Dim utc2 As System.DateTimeOffset
-            Dim jstdate_j2 As String
 
 
             ffp = 0
@@ -1434,8 +1425,6 @@ Public Class Form14
                         utc1 = jst1.ToUniversalTime
                         Utcdate_u1 = utc1.ToString("yyyy/MM/dd HH:mm")
 
-                        tmpdate_u1 = utc1.ToString("yyyy/MM/dd")
-                        Utctime_u1 = utc1.ToString("HH:mm")
                         buf2 = Replace(buf2, "/", "-")
                         lbuf = Replace(lbuf, "/", "-")
 
@@ -1445,7 +1434,6 @@ Public Class Form14
 
                         PrintLine(fileNo2, "  " & h_call & h_date_org & h_band & h_mode & h_date_u)
                     Else
-                        Ajst = buf3 & ":00"
                         buf3 = Replace(buf3, "U", "")
 
                         Abuf2 = buf2 & " " & buf3 & ":00"
@@ -1455,11 +1443,9 @@ Public Class Form14
                         'parameter ( Date , offset )
                         utc2 = New DateTimeOffset(utctime1, New TimeSpan(-9, 0, 0))
                         jst2 = utc2.ToUniversalTime
-                        Autcdate_u2 = jst2.ToString("yyyy/MM/dd HH:mm")
-                        jstdate_j2 = jst2.ToString("yyyy/MM/dd")
-                        Autctime_u2 = jst2.ToString("HH:mm")
-                        Autcdate_u2 = Replace(Autcdate_u2, "/", "-")
-                        h_date_j = Autcdate_u2 & "J"
+                        jstdate_j2 = jst2.ToString("yyyy/MM/dd HH:mm")
+                        jstdate_j2 = Replace(jstdate_j2, "/", "-")
+                        h_date_j = jstdate_j2 & "J"
 
                         PrintLine(fileNo2, "  " & h_call & h_date_org & h_band & h_mode & h_date_j)
 
@@ -1515,11 +1501,9 @@ Public Class Form14
             Dim delimStr(0) As String
             delimStr(0) = ","
 
-            Dim Buf As String
-            Buf = ttmp
             Dim itemAry As String()
 
-            itemAry = Buf.Split(delimStr, System.StringSplitOptions.None)
+            itemAry = ttmp.Split(delimStr, System.StringSplitOptions.None)
             ' Indexes 0 to 4 are call, date, time, band and mode, as written to Match_NG_lotw.csv.
             Match_NG_lotw_csv_ary(fp, 0) = itemAry(0)
             Match_NG_lotw_csv_ary(fp, 1) = itemAry(1)
@@ -1562,11 +1546,9 @@ Public Class Form14
             Dim delimStr(0) As String
             delimStr(0) = ","
 
-            Dim Buf As String
-            Buf = ttmp
             Dim itemAry As String()
 
-            itemAry = Buf.Split(delimStr, System.StringSplitOptions.None)
+            itemAry = ttmp.Split(delimStr, System.StringSplitOptions.None)
 
             freq_c = itemAry(4)
 

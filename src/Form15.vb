@@ -11,8 +11,7 @@ Public Class Form15
 
     Private Sub Form15_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '位置と大きさ
-        Dim fl As Boolean = System.IO.File.Exists(strPath & "ini\Form15_posi.ini")
-        If fl = True Then
+        If System.IO.File.Exists(strPath & "ini\Form15_posi.ini") Then
             load_posi_Form()
             Me.Top = Val(Form15_Top)
             Me.Left = Val(Form15_Left)

@@ -51,8 +51,6 @@ Public Class Form6
     End Sub
 
     Private Sub disp_csv()
-        Dim cnt As Integer
-        Dim s As String
         Dim ts() As String
         Dim dd() As String
         Dim myConnection As OleDbConnection
@@ -66,7 +64,6 @@ Public Class Form6
         Dim myRow As DataRow
         Dim rowNum As Integer
         Dim s_ts() As String
-        Dim s_tmp As String
         Dim s_dd() As String
 
         '
@@ -86,10 +83,9 @@ Public Class Form6
                 ts(0) = ","
 
                 ' 読み込んだ1行をカンマで分割する
-                s = tmp                                          '1行読み込んで 
                 ' Every line must split into at least five fields, or dd(3) and dd(4) throw; the
                 ' reader and the output file are closed either way.
-                dd = s.Split(ts, StringSplitOptions.None)     ' を dd(0)〜dd(4)に分割
+                dd = tmp.Split(ts, StringSplitOptions.None)     ' 1行を dd(0)〜dd(4)に分割
 
                 buf1 = " " & dd(0)                              'buf1 = 識別
                 '
@@ -170,8 +166,7 @@ Public Class Form6
                             tmp = myRow(colNum).ToString
                             ReDim s_ts(0)
                             s_ts(0) = " "
-                            s_tmp = tmp
-                            s_dd = s_tmp.Split(s_ts, StringSplitOptions.None)
+                            s_dd = tmp.Split(s_ts, StringSplitOptions.None)
                             DataGridView1.Item(colNum, rowNum).Value = s_dd(0)
                         Else
                             If colNum = 1 Then

@@ -77,8 +77,8 @@ Public Class Form60
         Dim aaa As Integer
         DataGridView1.RowHeadersVisible = False
         DataGridView1.RowTemplate.HeaderCell = New dgvRowHeaderCell()
-        For i As Long = 0 To DataGridView1.ColumnCount - 1
-            DataGridView1.Columns(CInt(i)).HeaderCell = New dgvColumnHeaderCell()
+        For i As Integer = 0 To DataGridView1.ColumnCount - 1
+            DataGridView1.Columns(i).HeaderCell = New dgvColumnHeaderCell()
         Next i
         Dim style As DataGridViewCellStyle = DataGridView1.ColumnHeadersDefaultCellStyle
         style.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -224,15 +224,8 @@ Public Class Form60
             buf = Replace(buf, " ", "_")
             buf = Microsoft.VisualBasic.Left(buf, 13)
             buf1 = strPath & "QSL_Rcvd_Mark.csv"
-            tmp = strPath & login_id_ & "\Backup_QSL_Rcvd_Mark\"
-            ttmp = Replace(buf1, strPath, "")
-            ttmp = Replace(ttmp, "QSL_Rcvd_Mark.csv", "")
-            buf2 = Replace(buf1, ".csv", "_" & buf & ".csv")
-
             buf2 = strPath & login_id_ & "\Backup_QSL_Rcvd_Mark\" & "QSL_Rcvd_Mark_" & buf & ".csv"
-            Dim sourceFileName As String = buf1
-            Dim destFileName As String = buf2
-            File.Copy(sourceFileName, destFileName, True)
+            File.Copy(buf1, buf2, True)
         Catch ex As Exception
             MessageBox.Show("Form60.vb_Button8_sub()" & vbNewLine & ex.Message)
             Application.Exit()

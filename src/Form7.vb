@@ -101,11 +101,9 @@ Public Class Form7
                             tmp = row(j).ToString
                             Dim stArray2() As String
                             Dim strDelimiter2(0) As String
-                            Dim strTest2 As String
-                            strTest2 = tmp
 
                             strDelimiter2(0) = " "
-                            stArray2 = strTest2.Split(strDelimiter2, StringSplitOptions.None)
+                            stArray2 = tmp.Split(strDelimiter2, StringSplitOptions.None)
                             DataGridView1(j, i).Value = stArray2(0)
                         ElseIf j = 1 Then
                             ' Column 1 is cut to 10 characters. Like the other columns except 2,

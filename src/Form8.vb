@@ -93,9 +93,8 @@ Public Class Form8
                         If j = 2 Then
                             tmp = r(j).ToString
                             Dim sep As String() = New String() {" "}
-                            Dim tmp_tmp As String = tmp
-                            Dim tmp_tmp_tmp As String() = tmp_tmp.Split(sep, System.StringSplitOptions.None)
-                            Me.DataGridView1(j, p).Value = tmp_tmp_tmp(0)
+                            Dim words As String() = tmp.Split(sep, System.StringSplitOptions.None)
+                            Me.DataGridView1(j, p).Value = words(0)
                         ElseIf j = 1 Then
                             Me.DataGridView1(1, p).Value = " " & Strings.Left(r(j).ToString, 10)
                         Else

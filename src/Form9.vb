@@ -120,11 +120,9 @@ Public Class Form9
         Using cn As New OleDbConnection
 
             With cn
-                Dim strPath1 As String = strPath
-                Dim tblName As String = disp_file_name_0
                 ' IMEX=1 lets Jet read mixed-type columns as text. FMT=Delimited splits on commas.
-                .ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strPath1 & ";Extended Properties=""Text;HDR=YES;IMEX=1;FMT=Delimited"""
-                Using da As New OleDbDataAdapter("SELECT * FROM " & tblName, cn)
+                .ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & strPath & ";Extended Properties=""Text;HDR=YES;IMEX=1;FMT=Delimited"""
+                Using da As New OleDbDataAdapter("SELECT * FROM " & disp_file_name_0, cn)
                     Dim ds As New DataSet
 
                     da.Fill(ds)

@@ -582,7 +582,7 @@ Module Module1
         spl_ary = Split(hhmm_jst, ":")
         tim1(0) = Val(spl_ary(0))
         tim1(1) = Val(spl_ary(1))
-        tim1(2) = Val("00")
+        tim1(2) = 0
         dt = New DateTime(date1(0), date1(1), date1(2), tim1(0), tim1(1), tim1(2))
         ' dt has Kind Unspecified, so ConvertTimeToUtc treats it as the machine's local time zone.
         ' The result is Japan-to-UTC only when Windows is set to Japan time. Example at UTC+9:
@@ -593,7 +593,6 @@ Module Module1
         ' follows the Windows regional settings.
         ymd_utc = Format(convertDt, "yyyy/MM/dd")
         hhmm_utc = Format(convertDt, "HH:mm") & "U"
-        Exit Sub
     End Sub
 
 End Module
