@@ -867,19 +867,7 @@ Public Class Form14
                         tmp3 = Mid(buf2, 7, 2)
                         tmp4 = Mid(buf2, 9, 2)
                         tmp5 = Mid(buf2, 11, 2)
-                        Dim delimStr6(9) As String
-                        delimStr6(0) = tmp1
-                        delimStr6(1) = "/"
-                        delimStr6(2) = tmp2
-                        delimStr6(3) = "/"
-                        delimStr6(4) = tmp3
-                        delimStr6(5) = ","
-                        delimStr6(6) = tmp4
-                        delimStr6(7) = ":"
-                        delimStr6(8) = tmp5
-                        delimStr6(9) = "U"
-
-                        buf2 = String.Concat(delimStr6)
+                        buf2 = tmp1 & "/" & tmp2 & "/" & tmp3 & "," & tmp4 & ":" & tmp5 & "U"
 
                         '--
                         'バンドとモードに分解
@@ -939,19 +927,7 @@ Public Class Form14
                 tmp3 = Mid(buf2, 7, 2)
                 tmp4 = Mid(buf2, 9, 2)
                 tmp5 = Mid(buf2, 11, 2)
-                Dim delimStr6(9) As String
-                delimStr6(0) = tmp1
-                delimStr6(1) = "/"
-                delimStr6(2) = tmp2
-                delimStr6(3) = "/"
-                delimStr6(4) = tmp3
-                delimStr6(5) = ","
-                delimStr6(6) = tmp4
-                delimStr6(7) = ":"
-                delimStr6(8) = tmp5
-                delimStr6(9) = "U"
-
-                buf3 = String.Concat(delimStr6)
+                buf3 = tmp1 & "/" & tmp2 & "/" & tmp3 & "," & tmp4 & ":" & tmp5 & "U"
 
                 Match_NG_lotw_csv_rec = Match_NG_lotw_csv_rec + 1
 

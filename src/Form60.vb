@@ -74,7 +74,7 @@ Public Class Form60
     ''' Rebuilds the grid from the CSV file, so any unsaved grid edits are replaced.
     ''' </summary>
     Private Sub disp_csv_sub()
-        Dim aaa As Integer
+        Dim col_no As Integer
         DataGridView1.RowHeadersVisible = False
         DataGridView1.RowTemplate.HeaderCell = New dgvRowHeaderCell()
         For i As Integer = 0 To DataGridView1.ColumnCount - 1
@@ -84,8 +84,7 @@ Public Class Form60
         style.Alignment = DataGridViewContentAlignment.MiddleCenter
 
         Dim table As DataTable = New DataTable()
-        Dim name_d As String = "Old,CFM,New"
-        Dim name() As String = name_d.Split(",")
+        Dim name() As String = "Old,CFM,New".Split(",")
 
         For aa As Integer = 0 To 2
             ' Column names get a leading space, e.g. " Old". CsvFileSave writes these names as the
@@ -98,21 +97,21 @@ Public Class Form60
             parser.TextFieldType = Microsoft.VisualBasic.FileIO.FieldType.Delimited 'デリミタのタイプを指定
             parser.SetDelimiters(",") 'デリミタを指定
 
-            Dim row2() As String                     '１行分を格納する配列
+            Dim fields() As String                   '１行分を格納する配列
             Dim field As String                         '項目一つ分を格納する配列
             ' The first line is read and dropped as the header. Data starts at the second line.
-            row2 = parser.ReadFields()                '１行分を読み込み
+            fields = parser.ReadFields()              '１行分を読み込み
             While Not parser.EndOfData    'すべての項目を読み込むまで繰り返し
                 '１行分を読み込み、配列に格納
-                row2 = parser.ReadFields()
+                fields = parser.ReadFields()
                 '１行ずつ処理
-                aaa = 0
+                col_no = 0
                 Dim row As DataRow = table.NewRow()
-                For Each field In row2
+                For Each field In fields
                     ' Each value is shown with two leading spaces. CsvFileSave trims them off
                     ' again. A line with more than three fields makes row(3) throw.
-                    row(aaa) = "  " & field
-                    aaa = aaa + 1
+                    row(col_no) = "  " & field
+                    col_no = col_no + 1
                 Next
                 table.Rows.Add(row)
             End While
@@ -132,9 +131,8 @@ Public Class Form60
     Private Sub CsvFileSave(ByVal SaveFileName As String)
         ' Values are written with quote marks removed and spaces trimmed. A value holding a comma
         ' is put in quotes, so it reads back as one field.
-        Dim strFilePath As String = SaveFileName
         'CSVファイルを作成
-        Using objStreamWriter As New StreamWriter(strFilePath, False, System.Text.Encoding.Default)
+        Using objStreamWriter As New StreamWriter(SaveFileName, False, System.Text.Encoding.Default)
             'ヘッダを書き込む処理--------------------------------------------
             Dim strHed As String = ""
             Dim strDelimiter As String = ","
@@ -189,7 +187,7 @@ Public Class Form60
                 Next
             End With
         End Using
-        MessageBox.Show("現在表示中のデータを " & strFilePath & " で保存しました。")
+        MessageBox.Show("現在表示中のデータを " & SaveFileName & " で保存しました。")
     End Sub
 
     ''' <summary>
