@@ -861,13 +861,7 @@ Public Class Form14
                         ' hdb_date_org_ary(k) is sliced as yyyyMMddHHmm into "yyyy/MM/dd,HH:mmU".
                         ' The comma becomes a field separator, which is why both headers list Date
                         ' and Time as separate columns.
-                        buf2 = hdb_date_org_ary(k)
-                        tmp1 = Microsoft.VisualBasic.Left(buf2, 4)
-                        tmp2 = Mid(buf2, 5, 2)
-                        tmp3 = Mid(buf2, 7, 2)
-                        tmp4 = Mid(buf2, 9, 2)
-                        tmp5 = Mid(buf2, 11, 2)
-                        buf2 = tmp1 & "/" & tmp2 & "/" & tmp3 & "," & tmp4 & ":" & tmp5 & "U"
+                        buf2 = Date_csv(hdb_date_org_ary(k))
 
                         '--
                         'バンドとモードに分解
@@ -921,13 +915,7 @@ Public Class Form14
             ' No hdb record matched call, band_mode and window together, so the confirmation goes
             ' to Match_NG_lotw.csv with its own date in the same layout.
             If match_flag = 0 Then  '  if call and band_mode match and date not match
-                buf2 = lotw_date_org_ary(j)
-                tmp1 = Microsoft.VisualBasic.Left(buf2, 4)
-                tmp2 = Mid(buf2, 5, 2)
-                tmp3 = Mid(buf2, 7, 2)
-                tmp4 = Mid(buf2, 9, 2)
-                tmp5 = Mid(buf2, 11, 2)
-                buf3 = tmp1 & "/" & tmp2 & "/" & tmp3 & "," & tmp4 & ":" & tmp5 & "U"
+                buf3 = Date_csv(lotw_date_org_ary(j))
 
                 Match_NG_lotw_csv_rec = Match_NG_lotw_csv_rec + 1
 

@@ -17,13 +17,6 @@ Public Class Form4
         PrintLine(fileNo40, Label3.Text)
     End Sub
 
-    ''' <summary>
-    ''' "yyyyMMddHHmm" becomes "yyyy/MM/dd,HH:mmU", Form14's date and time columns.
-    ''' </summary>
-    Private Function Date_csv(ByVal s As String) As String
-        Return Strings.Left(s, 4) & "/" & Mid(s, 5, 2) & "/" & Mid(s, 7, 2) & "," & Mid(s, 9, 2) & ":" & Mid(s, 11, 2) & "U"
-    End Function
-
     Private Sub Match_sub()
         Dim line As String
         Dim j As Integer, k As Integer, l As Integer

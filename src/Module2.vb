@@ -241,6 +241,13 @@ Module Module2
 
     End Sub
 
+    ''' <summary>
+    ''' "yyyyMMddHHmm" becomes "yyyy/MM/dd,HH:mmU", the date and time columns of the match files.
+    ''' </summary>
+    Public Function Date_csv(ByVal s As String) As String
+        Return Left(s, 4) & "/" & Mid(s, 5, 2) & "/" & Mid(s, 7, 2) & "," & Mid(s, 9, 2) & ":" & Mid(s, 11, 2) & "U"
+    End Function
+
     Public Sub freq_to_band_sub()
 
         ' A frequency outside every range leaves band as it was set for the previous record.
